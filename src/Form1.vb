@@ -125,9 +125,8 @@ Public Class Form1
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If IsPrevInstance() Then
-            Me.Close()
-            Application.Exit()
-            Exit Sub
+            ' Ends at once: Form1_Closing would cancel a close while the form is visible.
+            End
         End If
         ' Creates the settings key before any setting is read or written.
         Reg.CreateKey(CRegistry.RootKey.HKEY_LOCAL_MACHINE, "Software\MCEJoy")
@@ -170,7 +169,7 @@ Public Class Form1
         Me.CmdReplay.Text = GetButtonTxt(GetSettingInt("CMDReplay", 4))
         Me.CmdSkip.Text = GetButtonTxt(GetSettingInt("CMDSkip", 5))
         Me.CmdChan.Text = GetButtonTxt(GetSettingInt("CMDChan", 6))
-        Me.CMDRecord.Text = GetButtonTxt(GetSettingInt("CMDRecord", -1))
+        Me.CMDRecord.Text = GetButtonTxt(GetSettingInt("CMDRecord", 7))
         Me.CmdVolume.Text = GetButtonTxt(GetSettingInt("CMDVolume", 8))
         If Reg.GetValueString(CRegistry.RootKey.HKEY_LOCAL_MACHINE, "Software\Microsoft\Windows\CurrentVersion\Run", "MCEJOY", "") <> "" Then
             CheckStartup.Checked = True
