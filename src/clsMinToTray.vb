@@ -6,6 +6,9 @@ Public Class clsMinToTray
 
     Private WithEvents frm As Form
     Private WithEvents icon As NotifyIcon
+    ' Set while a click on the icon restores the form: the Resize that Show raises while the
+    ' form is still minimised mustn't send it back.
+    Private restoring As Boolean
 
     Public Sub New(ByVal form As Form, ByVal caption As String, ByVal trayIcon As Icon)
         frm = form
@@ -32,15 +35,18 @@ Public Class clsMinToTray
     End Sub
 
     Private Sub frm_Resize(ByVal sender As Object, ByVal e As EventArgs) Handles frm.Resize
-        If frm.WindowState = FormWindowState.Minimized AndAlso frm.Visible Then ToTray()
+        If frm.WindowState = FormWindowState.Minimized AndAlso frm.Visible AndAlso Not restoring Then ToTray()
     End Sub
 
     Private Sub icon_Click(ByVal sender As Object, ByVal e As EventArgs) Handles icon.Click
+        restoring = True
         icon.Visible = False
         frm.Show()
         frm.WindowState = FormWindowState.Normal
         frm.Activate()
         frm.BringToFront()
+        Application.DoEvents()
+        restoring = False
     End Sub
 
     Private Sub frm_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles frm.FormClosed
