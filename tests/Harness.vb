@@ -48,16 +48,16 @@ Public MustInherit Class Harness
     End Function
 
     ''' <summary>
-    ''' Closes the window as its Exit button does; then ends the polling thread, which in the
-    ''' program ends with the process, so that it no longer reads the pads' shared state.
+    ''' Puts the window back in the tray and lets the tray take its icon, so that the icon goes
+    ''' for good with the window; closes the window as its Exit button does; then ends the polling
+    ''' thread, which in the program ends with the process, so that it no longer reads the pads.
     ''' </summary>
     Protected Sub ExitProgram(ByVal f As Form1)
-        Pump(Function()
-                 If Not f.IsDisposed Then f.Close()
-                 Return f.IsDisposed
-             End Function, 3000)
-        GetType(Form1).GetMethod("StopThread", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, Nothing)
+        If f.Visible Then CType(Find(f, "CmdOK"), Button).PerformClick()
         Pump(Function() False, 1000)
+        f.Close()
+        Assert.That(f.IsDisposed, "the window closes")
+        GetType(Form1).GetMethod("StopThread", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, Nothing)
     End Sub
 
     ''' <summary>Runs the window's messages until Done holds or Ms milliseconds have passed.</summary>
