@@ -22,11 +22,15 @@ Public Class clsMinToTray
     End Sub
 
     ''' <summary>
-    ''' Sends the form to the tray now.
+    ''' Sends the form to the tray. Called from Load, before the form is first shown, it hides the
+    ''' form once the show is done, so that the show doesn't leave the window on screen.
     ''' </summary>
     Public Sub manualexecute()
         frm.WindowState = FormWindowState.Minimized
-        ToTray()
+        frm.BeginInvoke(New MethodInvoker(Sub()
+                                              frm.Show()
+                                              ToTray()
+                                          End Sub))
     End Sub
 
     Private Sub ToTray()
