@@ -6,15 +6,17 @@ Imports MCEJOY
     Inherits Harness
 
     <Test> Public Sub StartFindsPadsGoesToTrayAndLoadsDefaultMappings()
-        Dim f As Form1 = StartProgram()
-        Assert.That(Find(f, "LblConnected").Text, [Is].EqualTo("2 devices connected."))
-        Assert.That(Registry.LocalMachine.OpenSubKey("Software\MCEJoy"), [Is].Not.Null)
-        Assert.That(TrayIcons().Length, [Is].EqualTo(1))
-        Dim captions As New List(Of String)
-        For Each name As String In {"CmdSelect", "CmdBack", "CmdPlayPause", "CmdStart", "CmdReplay", "CmdSkip", "CmdChan", "CMDRecord", "CmdVolume"}
-            captions.Add(Find(f, name).Text)
-        Next
-        Assert.That(captions, [Is].EqualTo({"1", "2", "3", "4", "5", "6", "7", "8", "9"}))
+        Dim program As Process = Launch()
+        Try
+            Assert.That(Pump(Function() TrayIcons().Length = 1, 15000), "the program reaches the tray")
+            Assert.That(X("xdotool", "search --onlyvisible --name ""^MCEJOY - """), [Is].Empty, "only the tray icon shows")
+            Assert.That(X("xdotool", "search --name ""^2 devices connected\.$"""), [Is].Not.Empty)
+            Assert.That(Registry.LocalMachine.OpenSubKey("Software\MCEJoy"), [Is].Not.Null)
+            Dim captions() As String = {"1", "2", "3", "4", "5", "6", "7", "8", "9", "N/A"}
+            Assert.That(captions.Where(Function(c) X("xdotool", "search --name ""^" & c & "$""") <> ""), [Is].EqualTo(captions.Take(9)))
+        Finally
+            program.Kill()
+        End Try
     End Sub
 
     <Test> Public Sub SecondCopyEndsAndFirstKeepsRunning()
