@@ -34,7 +34,9 @@ Public MustInherit Class Harness
         For Each f As Form1 In started
             If Not f.IsDisposed Then ExitProgram(f)
         Next
+        started.Clear()
         Directory.Delete(Pads, True)
+        File.Delete(Log)
         EndShells()
     End Sub
 
@@ -129,9 +131,9 @@ Public MustInherit Class Harness
         Return Process.GetProcessesByName("ehshell")
     End Function
 
-    Protected Shared Function StartShell() As Process
-        Return Process.Start(Path.Combine(Environment.GetEnvironmentVariable("MCEJOY_WINDIR"), "ehome", "ehshell.exe"))
-    End Function
+    Protected Shared Sub StartShell()
+        Process.Start(Path.Combine(Environment.GetEnvironmentVariable("MCEJOY_WINDIR"), "ehome", "ehshell.exe"))
+    End Sub
 
     Protected Shared Sub EndShells()
         For Each p As Process In Shells()
@@ -140,17 +142,26 @@ Public MustInherit Class Harness
         Next
     End Sub
 
+    ''' <summary>Runs an X tool and returns what it prints; again when a window it read went away.</summary>
     Protected Shared Function X(ByVal tool As String, ByVal args As String) As String
-        Dim p As Process = Process.Start(New ProcessStartInfo(tool, args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        Dim out As String = p.StandardOutput.ReadToEnd()
-        p.WaitForExit()
-        Return out.Trim()
+        For attempt As Integer = 1 To 3
+            Dim p As Process = Process.Start(New ProcessStartInfo(tool, args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+            Dim out As String = p.StandardOutput.ReadToEnd()
+            Dim err As String = p.StandardError.ReadToEnd()
+            p.WaitForExit()
+            If Not err.Contains("BadWindow") Then Return out.Trim()
+        Next
+        Return ""
     End Function
 
     ''' <summary>Clicks the one icon in the tray, as a user would.</summary>
     Protected Shared Sub ClickTray()
-        Assert.That(Pump(Function() TrayIcons().Length = 1), "the tray shows one icon")
-        X("xdotool", "mousemove 0 0 mousemove --window " & TrayIcons()(0) & " 8 8 click 1")
+        Dim icons() As String = Nothing
+        Assert.That(Pump(Function()
+                             icons = TrayIcons()
+                             Return icons.Length = 1
+                         End Function), "the tray shows one icon")
+        X("xdotool", "mousemove 0 0 mousemove --window " & icons(0) & " 8 8 click 1")
     End Sub
 
     ''' <summary>The windows of the icons shown in the tray's panel.</summary>
