@@ -2,7 +2,7 @@
 # make run:  starts the program with the stand-ins of stubs/; under Xvfb, with a window manager
 #            and a tray, when no desktop is there.
 OUT := $(CURDIR)/build
-NUNIT := $(HOME)/.nuget/packages/nunit.consolerunner/3.16.3/tools/nunit3-console.exe
+NUNIT = $(shell dotnet nuget locals global-packages --list | sed "s/^global-packages: //")nunit.consolerunner/3.16.3/tools/nunit3-console.exe
 DESKTOP := openbox & trayer &
 export MONO_IOMAP := all
 export LD_LIBRARY_PATH := $(OUT)

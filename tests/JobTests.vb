@@ -9,7 +9,7 @@ Imports MCEJOY
         Dim program As Process = Launch()
         Try
             Assert.That(Pump(Function() TrayIcons().Length = 1, 15000), "the program reaches the tray")
-            Assert.That(X("xdotool", "search --onlyvisible --name ""^MCEJOY - """), [Is].Empty, "only the tray icon shows")
+            Assert.That(Pump(Function() X("xdotool", "search --onlyvisible --name ""^MCEJOY - """) = ""), "only the tray icon shows")
             Assert.That(X("xdotool", "search --name ""^2 devices connected\.$"""), [Is].Not.Empty)
             Assert.That(Registry.LocalMachine.OpenSubKey("Software\MCEJoy"), [Is].Not.Null)
             Dim captions() As String = {"1", "2", "3", "4", "5", "6", "7", "8", "9", "N/A"}
