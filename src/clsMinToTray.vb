@@ -22,15 +22,21 @@ Public Class clsMinToTray
     End Sub
 
     ''' <summary>
-    ''' Sends the form to the tray. Called from Load, before the form is first shown, it hides the
-    ''' form once the show is done, so that the show doesn't leave the window on screen.
+    ''' Sends the form to the tray now. Called from Load, the show that follows can still put the
+    ''' window up through the window manager, so a hidden form is sent again once that has settled.
     ''' </summary>
     Public Sub manualexecute()
         frm.WindowState = FormWindowState.Minimized
-        frm.BeginInvoke(New MethodInvoker(Sub()
-                                              frm.Show()
-                                              ToTray()
-                                          End Sub))
+        ToTray()
+        Dim settle As New Timer With {.Interval = 500}
+        AddHandler settle.Tick, Sub()
+                                    settle.Dispose()
+                                    If Not frm.Visible AndAlso Not frm.IsDisposed Then
+                                        frm.Show()
+                                        ToTray()
+                                    End If
+                                End Sub
+        settle.Start()
     End Sub
 
     Private Sub ToTray()
