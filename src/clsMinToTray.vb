@@ -9,6 +9,9 @@ Public Class clsMinToTray
     ' Set while a click on the icon restores the form: the Resize that Show raises while the
     ' form is still minimised mustn't send it back.
     Private restoring As Boolean
+    ' Set when a close was cancelled because the form was still up: with a window manager that
+    ' minimises it a moment later, the close is made again once the form is in the tray.
+    Private closePending As Boolean
 
     Public Sub New(ByVal form As Form, ByVal caption As String, ByVal trayIcon As Icon)
         frm = form
@@ -42,6 +45,14 @@ Public Class clsMinToTray
     Private Sub ToTray()
         frm.Hide()
         icon.Visible = True
+        If closePending Then
+            closePending = False
+            frm.Close()
+        End If
+    End Sub
+
+    Private Sub frm_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles frm.FormClosing
+        closePending = e.Cancel
     End Sub
 
     Private Sub frm_Resize(ByVal sender As Object, ByVal e As EventArgs) Handles frm.Resize
