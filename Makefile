@@ -23,7 +23,7 @@ build:
 test: build
 	rm -rf $(OUT)/test-registry
 	MONO_REGISTRY_PATH=$(OUT)/test-registry xvfb-run -a -s "-screen 0 1024x768x24" \
-	  sh -c '$(DESKTOP) sleep 2; mono "$(NUNIT)" $(NUNIT_ARGS) --workers=0 --noresult tests/bin/Debug/net48/MCEJOY.Tests.dll' \
+	  sh -c '$(DESKTOP) sleep 2; mono "$(NUNIT)" $(NUNIT_ARGS) --inprocess --workers=0 --noresult tests/bin/Debug/net48/MCEJOY.Tests.dll' \
 	  | tee $(OUT)/test.log
 	@sed -n 's/.*Test Count: [0-9]*, Passed: \([0-9]*\), Failed: \([0-9]*\).*/\1 passed, \2 failed/p' $(OUT)/test.log | tail -1
 	@grep -q "Overall result: Passed" $(OUT)/test.log

@@ -55,7 +55,11 @@ Public MustInherit Class Harness
     ''' thread, which in the program ends with the process, so that it no longer reads the pads.
     ''' </summary>
     Protected Sub ExitProgram(ByVal f As Form1)
-        If f.Visible Then CType(Find(f, "CmdOK"), Button).PerformClick()
+        For attempt As Integer = 1 To 3
+            If Not f.Visible Then Exit For
+            CType(Find(f, "CmdOK"), Button).PerformClick()
+            Pump(Function() Not f.Visible, 2000)
+        Next
         Pump(Function() False, 1000)
         f.Close()
         Assert.That(f.IsDisposed, "the window closes")

@@ -32,7 +32,7 @@ Imports MCEJOY
 
     <Test> Public Sub TrayClickOpensSettingsAndCloseRestartsPollingInTray()
         Dim f As Form1 = OpenSettings(StartProgram())
-        Assert.That(f.WindowState, [Is].EqualTo(FormWindowState.Normal))
+        Assert.That(Pump(Function() f.WindowState = FormWindowState.Normal), "the window opens in its normal state")
         CType(Find(f, "CmdOK"), Button).PerformClick()
         Assert.That(Pump(Function() Not f.Visible), "Close puts the window back in the tray")
         Assert.That(TrayIcons().Length, [Is].EqualTo(1))
