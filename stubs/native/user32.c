@@ -73,12 +73,6 @@ intptr_t SetActiveWindow(intptr_t hwnd)
     return 0;
 }
 
-int CloseWindow(intptr_t hwnd)
-{
-    record("CloseWindow %ld", (long)hwnd);
-    return 1;
-}
-
 typedef struct {
     int32_t length, flags, showCmd;
     int32_t ptMinPosition[2], ptMaxPosition[2], rcNormalPosition[4];
