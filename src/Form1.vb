@@ -26,7 +26,7 @@ Public Class Form1
         Dim rcNormalPosition As Rectx
     End Structure
 
-    Public Declare Function GetWindowsDirectory Lib "kernel32" Alias "GetWindowsDirectoryA" (ByVal lpBuffer As String, ByVal nSize As Long) As Long
+    Public Declare Function GetWindowsDirectory Lib "kernel32" Alias "GetWindowsDirectoryA" (ByVal lpBuffer As String, ByVal nSize As Integer) As Integer
 
     Public Sub New()
         MyBase.New()
@@ -196,10 +196,10 @@ Public Class Form1
 
     End Sub
     Private Sub Form1_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        ' Setting ButCancel ends any pending button capture. The close is cancelled only while the
-        ' form is still visible after minimising.
-        ButCancel = True
+        ' Setting ButCancel after MinTotray, which clears it, ends any pending button capture. The
+        ' close is cancelled only while the form is still visible after minimising.
         Me.MinTotray()
+        ButCancel = True
         If Me.Visible Then
             e.Cancel = True
         End If

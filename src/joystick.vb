@@ -81,15 +81,15 @@ Public Class joystick
                 Catch
                 End Try
             Next i
-            Try
-                Application.DoEvents()
-                Thread.Sleep(10)
-                Application.DoEvents()
-                InitDirectInput(frm)
-            Catch
-                Exit Sub
-            End Try
         End If
+        Try
+            Application.DoEvents()
+            Thread.Sleep(10)
+            Application.DoEvents()
+            InitDirectInput(frm)
+        Catch
+            Exit Sub
+        End Try
     End Sub
     Public Sub GetData()
         ' Does nothing until devices have been set up.

@@ -181,6 +181,15 @@ Imports MCEJOY
         File.Delete(Path.Combine(Pads, "pad0"))
         joy.RefreshDevice(f)
         Assert.That(joy.NumDevices, [Is].EqualTo(1))
+        For Each pad As String In Directory.GetFiles(Pads)
+            File.Delete(pad)
+        Next
+        joy.RefreshDevice(f)
+        Assert.That(joy.NumDevices, [Is].EqualTo(-1))
+        SetPad(0)
+        SetPad(1)
+        joy.CheckForNewDevices(f)
+        Assert.That(joy.NumDevices, [Is].EqualTo(1), "pads plugged in after none")
     End Sub
 
     <Test> Public Sub TypedTextGoesOutAsKeyPresses()
