@@ -245,11 +245,9 @@ Public Class Form1
         ' "x" gives the default.
         Dim s As String = Reg.GetValueString(CRegistry.RootKey.HKEY_LOCAL_MACHINE, "Software\MCEJoy", Setting, "")
         If s <> "" Then
-            Dim sz As String
             Dim ix As Integer
             Try
-                sz = CStr(CInt(s))
-                ix = CInt(sz)
+                ix = CInt(s)
             Catch ex As Exception
                 ix = DefaultVal
             End Try
@@ -403,11 +401,9 @@ Public Class Form1
 
     Private Sub FunctionThread()
         Dim but As CMD
-        Dim Lastbut As Integer = 0
         Dim d As Direction
         Dim i, x As Integer
-        Dim Lastdir As String = ""
-        While (1 = 1)
+        While True
             Thread.Sleep(70)
             ' Keys are sent only while the settings window is hidden, so pressing pad buttons
             ' during configuration does not drive the media shell.
@@ -415,7 +411,6 @@ Public Class Form1
                 If Joy.NumDevices >= 0 Then
                     Joy.GetData()
                     d = Direction.NotSet
-                    Lastbut = -1
                     but = CMD.NotSet
                     For i = 0 To Joy.NumDevices
                         Dim buf() As Byte = joystick.state(i).GetButtons
@@ -447,7 +442,6 @@ Public Class Form1
                     Next
 
                     If Not (d = Direction.NotSet And but = CMD.NotSet) Then
-                        Lastdir = ""
                         ' Stick navigation only goes to a running, non-minimised ehshell. The
                         ' window is brought to the front first so the arrow keys land there.
                         If but = CMD.NotSet And Not d = Direction.NotSet Then
@@ -628,7 +622,6 @@ Public Class Form1
         ' Each character becomes one byte from Asc. An empty string gives an empty array.
         Dim keys(Len(keystosend) - 1) As Byte
 
-        i = 0
         For i = 1 To Len(keystosend)
             keys(i - 1) = Asc(Mid$(keystosend, i, 1))
         Next i
@@ -640,15 +633,14 @@ Public Class Form1
         'returns true if minimized
         'returns false if not minimized -or not running
 
-        Dim r As Integer
         Dim wp As WINDOWPLACEMENT
         If UBound(System.Diagnostics.Process.GetProcessesByName("ehshell")) >= 0 Then
             Dim pp As Process
             For Each pp In System.Diagnostics.Process.GetProcessesByName("ehshell")
-                r = GetWindowPlacement(pp.MainWindowHandle, wp)
+                GetWindowPlacement(pp.MainWindowHandle, wp)
                 ' A showCmd of 2 is SW_SHOWMINIMIZED. If any ehshell window is minimised, the
                 ' result is True.
-                If CDbl(wp.showCmd.ToString()) = 2 Then
+                If wp.showCmd = 2 Then
                     Return True
                 End If
             Next
