@@ -20,7 +20,6 @@ Public Class joystick
         Try
             NumDevices = -1
             Dim objectInstance As DeviceObjectInstance
-            Dim didObjects As Boolean = False
 
             For Each deviceInstance As DeviceInstance In Manager.GetDevices(DeviceClass.GameControl, EnumDevicesFlags.AttachedOnly)
                 NumDevices += 1
@@ -38,8 +37,6 @@ Public Class joystick
                     ' focus.
                     applicationDevice(NumDevices).SetCooperativeLevel(frm, CooperativeLevelFlags.NonExclusive Or CooperativeLevelFlags.Background)
                 End If
-
-                didObjects = True
             Next
 
             If NumDevices = -1 Then Return False
@@ -126,7 +123,6 @@ Public Class joystick
     Public Sub CheckForNewDevices(ByVal frm As Form)
 
         Dim value As Integer = -1
-        Dim found As Boolean = False
         For Each deviceInstance As DeviceInstance In Manager.GetDevices(DeviceClass.GameControl, EnumDevicesFlags.AttachedOnly)
             value += 1
 
